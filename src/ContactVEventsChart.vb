@@ -202,9 +202,9 @@ Public Class ContactVEventsChart
     End Sub
 
     Private Function GetPositionInListBasedOnDate(contactStats As List(Of DashboardContactsVEventsContactDataIC), startDate As DateTime) As Integer
-        ' Dates must match to the tick, time of day included, so a start date at midnight only
-        ' finds a point stamped at midnight. More than one match makes SingleOrDefault throw.
-        Dim pnt As DashboardContactsVEventsContactDataIC = contactStats.SingleOrDefault(Function(c) c.ActivityDate.CompareTo(startDate) = 0)
+        ' Compares the point's day with the start date, so the time of day is left out. More than
+        ' one match makes SingleOrDefault throw.
+        Dim pnt As DashboardContactsVEventsContactDataIC = contactStats.SingleOrDefault(Function(c) c.ActivityDate.Date.CompareTo(startDate) = 0)
         ' With no match, this is the index of the default value, which is -1 if the list does not
         ' hold it.
         Return contactStats.IndexOf(pnt)
