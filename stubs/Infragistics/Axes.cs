@@ -69,7 +69,6 @@ namespace Infragistics.Win.DataVisualization
     public class NumericYAxis : NumericAxis
     {
         public double ScaleValue(double value) => Plot.Bottom - Fraction(value) * Plot.Height;
-        public double UnscaleValue(double pixel) => MinimumValue + (Plot.Bottom - pixel) / Plot.Height * (MaximumValue - MinimumValue);
 
         internal override void Draw(Graphics g, RectangleF plot)
         {
