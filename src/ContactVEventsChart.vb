@@ -35,10 +35,11 @@ Public Class ContactVEventsChart
 
 
     Public Sub LoadData()
-        ' LoadData runs on every date change, so the old axes and series are removed first or they
-        ' would pile up.
+        ' LoadData runs on every date change, so the old axes, series and marker lines are removed
+        ' first or they would pile up.
         _ultraDataChart.Axes.Clear()
         _ultraDataChart.Series.Clear()
+        lines.Clear()
         Dim fromDate As Date = _fromDate.Value
         Dim toDate As Date = _toDate.Value
         Dim ts As TimeSpan = toDate.Subtract(fromDate)

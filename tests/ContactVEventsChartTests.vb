@@ -1,4 +1,5 @@
 Imports System.Drawing
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports DataChartGap.DataGridVerticalGridlines
 Imports Infragistics.Portable.Components.UI
@@ -38,6 +39,11 @@ Public Class ContactVEventsChartTests
 
             toDate.Value = CDate(fromDate.Value).AddDays(-4)
             Assert.Equal(TimeSpan.FromDays(1), Chart(form).Axes.OfType(Of CategoryDateTimeXAxis).Single.Interval)
+
+            ' Each reload keeps one marker line per marketing event, not the lines of earlier loads.
+            Dim chartBuilder = GetType(Form1).GetField("_contactsVEventsChart", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)
+            Dim markerLines = CType(GetType(ContactVEventsChart).GetField("lines", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(chartBuilder), List(Of DataChartLine))
+            Assert.Equal(2, markerLines.Count)
         End Using
     End Sub
 
