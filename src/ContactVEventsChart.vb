@@ -57,8 +57,6 @@ Public Class ContactVEventsChart
         Dim numericAxis21 As Infragistics.Win.DataVisualization.NumericYAxis
         Dim upperRange As Integer
         Dim lowerRange As Integer
-        Dim majorInterval As Integer
-        Dim countPerAxisLabel As Integer
 
         ' Aims at about ten date labels. A 25 day range gives 2.5, which rounds to 3 days per
         ' label. Under 5 days rounds to 0, which is raised to 1 below.
@@ -93,11 +91,9 @@ Public Class ContactVEventsChart
         dateAxis.LabelFontSize = 9
         dateAxis.LabelLocation = AxisLabelsLocation.OutsideBottom
 
-        countPerAxisLabel = interval
-        majorInterval = countPerAxisLabel
         ' Keeps at least one day between labels, so a short or reversed range still gets a valid
         ' interval.
-        dateAxis.Interval = New TimeSpan(CType(Math.Max(majorInterval, 1), Integer), 0, 0, 0)
+        dateAxis.Interval = New TimeSpan(Math.Max(interval, 1), 0, 0, 0)
 
         dateAxis.Label = "ActivityDate"
         dateAxis.DataSource = ContactStatsAdded
