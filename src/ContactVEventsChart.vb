@@ -54,7 +54,7 @@ Public Class ContactVEventsChart
         Dim categoryAxis As Infragistics.Win.DataVisualization.CategoryXAxis
 
 
-        Dim numericAxis21 As Infragistics.Win.DataVisualization.NumericYAxis
+        Dim valueAxis As Infragistics.Win.DataVisualization.NumericYAxis
         Dim upperRange As Integer
         Dim lowerRange As Integer
 
@@ -115,34 +115,34 @@ Public Class ContactVEventsChart
         categoryAxis.DataSource = indices
 
         ' Setup the Y (Value based) Axis
-        numericAxis21 = New Infragistics.Win.DataVisualization.NumericYAxis
+        valueAxis = New Infragistics.Win.DataVisualization.NumericYAxis
         ' Clamping to at least 5 and at most -2 keeps zero inside the axis, which the crossing
         ' value of 0 needs. With the sample data the axis runs from -2 to 9.
-        numericAxis21.MaximumValue = System.Math.Max(upperRange, 5)
-        numericAxis21.MinimumValue = System.Math.Min(lowerRange, -2)
-        numericAxis21.MajorStroke = Brushes.Transparent 'set to transparent in comparison to the 'StrokeLineCap ="Round"'
-        numericAxis21.MinorStroke = Brushes.Transparent
-        numericAxis21.Stroke = Brushes.Black
-        numericAxis21.StrokeThickness = 2
+        valueAxis.MaximumValue = System.Math.Max(upperRange, 5)
+        valueAxis.MinimumValue = System.Math.Min(lowerRange, -2)
+        valueAxis.MajorStroke = Brushes.Transparent 'set to transparent in comparison to the 'StrokeLineCap ="Round"'
+        valueAxis.MinorStroke = Brushes.Transparent
+        valueAxis.Stroke = Brushes.Black
+        valueAxis.StrokeThickness = 2
 
 
-        dateAxis.CrossingAxis = numericAxis21 ' IMPORTANT, for the scaling to work correctly on the X Axis, this must be set to the Numeric axis!
+        dateAxis.CrossingAxis = valueAxis ' IMPORTANT, for the scaling to work correctly on the X Axis, this must be set to the Numeric axis!
         dateAxis.CrossingValue = 0
 
 
         dateAxis.Title = "Date"
-        numericAxis21.LabelExtent = 60
-        numericAxis21.LabelFontSize = 10
-        numericAxis21.LabelFontFamily = "Arial"
+        valueAxis.LabelExtent = 60
+        valueAxis.LabelFontSize = 10
+        valueAxis.LabelFontFamily = "Arial"
         ' Add the Axes to the chart
         _ultraDataChart.Axes.Add(dateAxis)
         _ultraDataChart.Axes.Add(categoryAxis)
-        _ultraDataChart.Axes.Add(numericAxis21)
+        _ultraDataChart.Axes.Add(valueAxis)
 
         Dim series1 = New LineSeries
         series1.Title = "Contacts Added"
         series1.XAxis = dateAxis
-        series1.YAxis = numericAxis21
+        series1.YAxis = valueAxis
         series1.ValueMemberPath = "ContactCount"
         series1.DataSource = ContactStatsAdded
         series1.Thickness = 1.5
@@ -151,7 +151,7 @@ Public Class ContactVEventsChart
         Dim series2 = New LineSeries
         series2.Title = "Contacts Deleted"
         series2.XAxis = dateAxis
-        series2.YAxis = numericAxis21
+        series2.YAxis = valueAxis
         series2.ValueMemberPath = "ContactCount"
         series2.DataSource = ContactStatsDeleted
         series2.Thickness = 1.5
@@ -267,8 +267,8 @@ Public Class ContactVEventsChart
     ''' </summary>
     Private Sub _ultraDataChart_RefreshCompleted(sender As Object, e As EventArgs) Handles _ultraDataChart.RefreshCompleted
         Dim xAxis As CategoryXAxis = _ultraDataChart.Axes.OfType(Of CategoryXAxis).FirstOrDefault
-        Dim yAxis As NumericXAxis = _ultraDataChart.Axes.OfType(Of NumericXAxis).FirstOrDefault
-        If xAxis IsNot Nothing AndAlso yAxis IsNot Nothing Then
+        Dim lineXAxis As NumericXAxis = _ultraDataChart.Axes.OfType(Of NumericXAxis).FirstOrDefault
+        If xAxis IsNot Nothing AndAlso lineXAxis IsNot Nothing Then
             For Each line As DataChartLine In lines
                 Dim pos As Double = xAxis.ScaleValue(line.TargetValue)
                 Dim addForColumn As Boolean = False
@@ -280,7 +280,7 @@ Public Class ContactVEventsChart
                     ' half a category width to sit on the column.
                     pos += _ultraDataChart.Series.OfType(Of CategorySeries).First.GetCategoryWidth() / 2
                 End If
-                Dim drawValue As Double = yAxis.UnscaleValue(pos)
+                Dim drawValue As Double = lineXAxis.UnscaleValue(pos)
                 line.UpdateLine(drawValue)
             Next
         End If
