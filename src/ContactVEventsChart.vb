@@ -160,8 +160,8 @@ Public Class ContactVEventsChart
         ' Set the data source and add the Series to the chart
         _ultraDataChart.Series.Add(series1)
         _ultraDataChart.Series.Add(series2)
-        _ultraDataChart.HorizontalZoomable = 1
-        _ultraDataChart.VerticalZoomable = 1
+        _ultraDataChart.HorizontalZoomable = True
+        _ultraDataChart.VerticalZoomable = True
 
         _ultraDataChart.Show()
         Me._ultraDataChart.Legend = _ultraLegend
