@@ -168,8 +168,7 @@ Public Class ContactVEventsChart
         Dim marketingData As List(Of MarketingCalendarDataIC) = Me.GetMarketingCalendarData
         For Each marketingItem As MarketingCalendarDataIC In marketingData
             ' Color.FromName gives a colour with all ARGB parts zero for a name it does not know.
-            Dim lns As New DataChartLine(Me._ultraDataChart, Me.GetPositionInListBasedOnDate(ContactStatsAdded, marketingItem.StartDate.Date), marketingItem.EventTypeDescription, Drawing.Color.FromName(marketingItem.CalendarColour))
-            lines.Add(lns)
+            lines.Add(New DataChartLine(Me._ultraDataChart, Me.GetPositionInListBasedOnDate(ContactStatsAdded, marketingItem.StartDate.Date), marketingItem.EventTypeDescription, Drawing.Color.FromName(marketingItem.CalendarColour)))
         Next
 
         SetAxisHandler()
@@ -384,8 +383,8 @@ Public Class ContactVEventsChart
 
     Private Function GetMarketingCalendarData() As List(Of MarketingCalendarDataIC)
 
-        Dim _marketingCalendarDataIC As New List(Of MarketingCalendarDataIC)
-        _marketingCalendarDataIC.Add(New MarketingCalendarDataIC() With {
+        Dim marketingCalendarData As New List(Of MarketingCalendarDataIC)
+        marketingCalendarData.Add(New MarketingCalendarDataIC() With {
                                                                              .ItemId = 1,
                                                                              .TypeId = 1,
                                                                              .EventTypeDescription = "Advert",
@@ -395,7 +394,7 @@ Public Class ContactVEventsChart
                                                                              .HasAttachments = 0,
                                                                              .CalendarColour = "Orange"
                                                                              })
-        _marketingCalendarDataIC.Add(New MarketingCalendarDataIC() With {
+        marketingCalendarData.Add(New MarketingCalendarDataIC() With {
                                                                              .ItemId = 1,
                                                                              .TypeId = 2,
                                                                              .EventTypeDescription = "Share Sale",
@@ -407,6 +406,6 @@ Public Class ContactVEventsChart
                                                                              })
 
 
-        Return _marketingCalendarDataIC
+        Return marketingCalendarData
     End Function
 End Class
