@@ -9,7 +9,7 @@ Public Class Form1
 
     Private _contactsVEventsChart As ContactVEventsChart
 
-    Private Sub SetupContactsVEventschart()
+    Private Sub SetupContactsVEventsChart()
 
         ' The chart is built only once; later calls just reload its data.
         If _contactsVEventsChart Is Nothing Then
@@ -22,14 +22,14 @@ Public Class Form1
     End Sub
 
     Private Sub LoadContactVEventData()
-        ' Does nothing until SetupContactsVEventschart has created the chart.
+        ' Does nothing until SetupContactsVEventsChart has created the chart.
         If Not _contactsVEventsChart Is Nothing Then
             _contactsVEventsChart.LoadData()
         End If
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        SetupContactsVEventschart()
+        SetupContactsVEventsChart()
 
         ' The default range is ten to five days back, and keeps the current time of day.
         ContactsVEventsFromUltraCalendarCombo.Value = Now.AddDays(-10)
